@@ -34,7 +34,7 @@ export PGPASSWORD=lab
 psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U lab -d lab -f db/schema.sql
 [ "${SEED:-yes}" = no ] || psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U lab -d lab -f stubs/seed.sql
 
-dotnet build src/App.vbproj -nologo -v q
+dotnet build src/App.vbproj -nologo -v q | grep -E "error|warning" || true
 cp stubs/Login.aspx src/Login.aspx
 
 stop
@@ -44,4 +44,5 @@ PATH="$PWD/stubs:$PATH" nohup fastcgi-mono-server4 /applications=/:"$PWD/src" /s
 echo $! >"$RUN/fastcgi.pid"
 sed -e "s|__RUN__|$RUN|g" -e "s|__PORT__|$PORT|g" -e "s|__FCGI__|$FCGI|g" nginx.conf >"$RUN/nginx.conf"
 nginx -c "$RUN/nginx.conf"
+for _ in $(seq 60); do (exec 3<>/dev/tcp/127.0.0.1/$FCGI) 2>/dev/null && break; sleep 1; done
 echo "The page: http://127.0.0.1:$PORT/ExternalSampleReceipt.aspx (sign in with any user code and HO code HO1)"
