@@ -9,9 +9,11 @@ RUN=${TMPDIR:-/tmp}/lab-site-$PORT
 export MONO_IOMAP=all
 
 stop() {
-    [ -f "$RUN/nginx.pid" ] && kill "$(cat "$RUN/nginx.pid")" 2>/dev/null || true
-    [ -f "$RUN/fastcgi.pid" ] && kill "$(cat "$RUN/fastcgi.pid")" 2>/dev/null || true
-    rm -f "$RUN"/*.pid
+    for name in nginx fastcgi; do
+        pid=$(cat "$RUN/$name.pid" 2>/dev/null) || continue
+        kill "$pid" 2>/dev/null && while kill -0 "$pid" 2>/dev/null; do sleep 0.2; done
+        rm -f "$RUN/$name.pid"
+    done
 }
 if [ "${1:-}" = stop ]; then stop; exit 0; fi
 
