@@ -32,11 +32,11 @@ SELECT 'CREATE ROLE lab LOGIN PASSWORD ''lab''' WHERE NOT EXISTS (SELECT FROM pg
 SELECT 'CREATE DATABASE lab OWNER lab' WHERE NOT EXISTS (SELECT FROM pg_database WHERE datname = 'lab')\gexec
 SQL
 fi
-export PGPASSWORD=lab
+export PGPASSWORD=lab PGOPTIONS=--client-min-messages=warning
 psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U lab -d lab -f db/schema.sql
 [ "${SEED:-yes}" = no ] || psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -U lab -d lab -f stubs/seed.sql
 
-dotnet build src/App.vbproj -nologo -v q | grep -E "error|warning" || true
+dotnet build src/App.vbproj -nologo -v q
 cp stubs/Login.aspx src/Login.aspx
 
 stop

@@ -1,5 +1,5 @@
 -- Stands in for the data the rest of the hospital system holds: reference hospitals, reject
--- reasons and today's pending samples for HO code HO1. Loaded again on every start.
+-- reasons and pending samples for HO code HO1, dated today again on every start.
 INSERT INTO reference_hospital VALUES ('RH1', 'City General Hospital'), ('RH2', 'North Clinic'), ('RH3', 'Lakeside Medical Centre')
     ON CONFLICT DO NOTHING;
 INSERT INTO reject_reason VALUES ('R1', 'Sample haemolysed', 'P'), ('R2', 'Label missing', 'P'), ('R3', 'Insufficient quantity', 'P'),
@@ -13,4 +13,4 @@ SELECT v.*, date_trunc('day', now()) + interval '9 hours' FROM (VALUES
     ('B103', '1', 'P300', 'URC', 'MH1', 'HO1', 'RH2', 'S5002', 'BL901', 'Urine', 'PT02', 'Ravi Kumar', '5550102', 'MRN12', 'Urine culture'),
     ('B104', '1', 'P400', 'TSH', 'MH1', 'HO1', 'RH3', 'S5003', 'BL902', 'Serum', 'PT03', 'Maria Lopez', '5550103', 'MRN13', 'Thyroid stimulating hormone')
 ) AS v
-ON CONFLICT DO NOTHING;
+ON CONFLICT (bmc_slno, bmc_cnt, pd_code, tsc_pdcodesub, destinationmhcode) DO UPDATE SET sample_date = EXCLUDED.sample_date;
