@@ -61,12 +61,12 @@
     <form id="form1" runat="server">
         <asp:ScriptManager ID="scripmanager1" runat="server" />
         <h2>External Sample Receipt</h2>
-        <div id="divMsg"></div>
         <asp:UpdateProgress ID="UpdateProgress1" runat="server" AssociatedUpdatePanelID="UpdParameter">
             <ProgressTemplate>Please wait...</ProgressTemplate>
         </asp:UpdateProgress>
         <asp:UpdatePanel ID="UpdParameter" runat="server">
             <ContentTemplate>
+                <div id="divMsg"></div>
                 <input type="hidden" id="hdnCancelRem" runat="server" />
                 <input type="hidden" id="hidCancelRemarkParam" runat="server" />
                 <input type="hidden" id="hidSearchType" runat="server" />
