@@ -3,6 +3,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export PORT=${TEST_PORT:-8181} SEED=no
-./start.sh
 trap './start.sh stop' EXIT
+./start.sh
 SITE_URL=http://127.0.0.1:$PORT/ dotnet test tests/Tests.vbproj
