@@ -65,7 +65,7 @@ Partial Class LabResult_SampleDispatch
             Dim _OpDtFrom As DateTime
             Dim _OpDtTo As DateTime
             Dim HoCode As Object
-            Dim _str_lab As String, IsaccpetSearch As String
+            Dim _str_lab As String, IsAcceptSearch As String
             Dim _LabField As String = ""
 
             If CmbIssueToLab.SelectedIndex > 0 Then
@@ -104,12 +104,12 @@ Partial Class LabResult_SampleDispatch
                 _str_lab = ""
             End If
 
-            IsaccpetSearch = "N"
+            IsAcceptSearch = "N"
 
             ' Accepted samples can only be reprinted, so accept and reject are hidden; pending
             ' samples can be accepted or rejected but not printed.
             If chkAccepted.Checked = True Then
-                IsaccpetSearch = "Y"
+                IsAcceptSearch = "Y"
                 BtnDeliverd.Visible = False
                 btnReject.Visible = False
                 btnBarcode.Visible = True
@@ -119,7 +119,7 @@ Partial Class LabResult_SampleDispatch
                 btnBarcode.Visible = False
             End If
 
-            _OpDt = (New LabPortalBLL).GetLabPendingReceiptDetails(_OpDtFrom, _OpDtTo, "", HoCode, _str_lab, txtID.Value, txtPatName.Value, txtsampleno.Value, txtmobileno.Value, txtrefclinicmrnno.Value, IsaccpetSearch)
+            _OpDt = (New LabPortalBLL).GetLabPendingReceiptDetails(_OpDtFrom, _OpDtTo, "", HoCode, _str_lab, txtID.Value, txtPatName.Value, txtsampleno.Value, txtmobileno.Value, txtrefclinicmrnno.Value, IsAcceptSearch)
 
             RptDelivery.DataSource = _OpDt
             RptDelivery.DataBind()
@@ -147,11 +147,11 @@ Partial Class LabResult_SampleDispatch
             Dim rtn As Boolean = False
 
             Dim lsDeliveryCore As List(Of TestDeliveryMark) = New List(Of TestDeliveryMark)
-            Dim _OpStrSmcSlNoList, _OpStrBillNo, _OpStrSampleTypeList, _OpStrBmcslno, strSmcSlno As String
+            Dim _OpStrSmcSlNoList, _OpStrBillNo, _OpStrSampleTypeList, _OpStrBmcSlnoList, strSmcSlno As String
             _OpStrSmcSlNoList = ""
             _OpStrBillNo = ""
             _OpStrSampleTypeList = ""
-            _OpStrBmcslno = ""
+            _OpStrBmcSlnoList = ""
             strSmcSlno = ""
             For Each _RItem As RepeaterItem In RptDelivery.Items
                 If (CType(_RItem.FindControl("ChkMark"), HtmlInputCheckBox).Checked = True) Then
@@ -188,10 +188,10 @@ Partial Class LabResult_SampleDispatch
                             End If
                             _OpStrSampleTypeList = _OpStrSampleTypeList & CType(_RItem.FindControl("hdnSampleType"), HtmlInputHidden).Value.Trim
 
-                            If _OpStrBmcslno <> "" Then
-                                _OpStrBmcslno = _OpStrBmcslno & ","
+                            If _OpStrBmcSlnoList <> "" Then
+                                _OpStrBmcSlnoList = _OpStrBmcSlnoList & ","
                             End If
-                            _OpStrBmcslno = _OpStrBmcslno & CType(_RItem.FindControl("hidBmcSlno"), HtmlInputHidden).Value.Trim
+                            _OpStrBmcSlnoList = _OpStrBmcSlnoList & CType(_RItem.FindControl("hidBmcSlno"), HtmlInputHidden).Value.Trim
 
 
 
@@ -215,14 +215,14 @@ Partial Class LabResult_SampleDispatch
 
             If rtn = True Then
                 ' Turns the comma list into a quoted list, e.g. "12,15" becomes "'12','15'".
-                hdnbslno.Value = "'" & _OpStrBmcslno.Replace(",", "','") & "'"
+                hdnbslno.Value = "'" & _OpStrBmcSlnoList.Replace(",", "','") & "'"
                 Dim sno As Integer = 0
                 Dim strTemp As String = ""
 
                 If _OpStrSmcSlNoList <> "" Then
                     Dim strBillnoAr As String() = _OpStrBillNo.Split(",")
                     Dim strSmcSlnoAr As String() = _OpStrSmcSlNoList.Split(",")
-                    Dim strSampleTYpeAr As String() = _OpStrSampleTypeList.Split(",")
+                    Dim strSampleTypeAr As String() = _OpStrSampleTypeList.Split(",")
 
                     Dim i As Integer
                     For i = 0 To strSmcSlnoAr.Length - 1
@@ -232,7 +232,7 @@ Partial Class LabResult_SampleDispatch
                         strTemp = strTemp & "<tr><td><input type='text' id='txtsampleNo_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSmcSlnoAr(i)) & "' style='border: none;width: 80%;' /> </td>" &
                                          "<td><input type='text' id='txtprintqty_" & CStr(sno) & "'style='width: 25%;' value='1' /></td>" &
                                          "<td><input type='hidden' id='hidbillno_" & CStr(sno) & "'style='width: 25%;' value='" & HttpUtility.HtmlEncode(strBillnoAr(i)) & "' /></td>" &
-                                         "<td><input type='hidden' id='hidSampleType_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSampleTYpeAr(i)) & "' /></td></tr>"
+                                         "<td><input type='hidden' id='hidSampleType_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSampleTypeAr(i)) & "' /></td></tr>"
                         sno = sno + 1
                     Next
                     tbdybarcode.InnerHtml = strTemp
@@ -370,11 +370,11 @@ Partial Class LabResult_SampleDispatch
         Try
 
             Dim lsDeliveryCore As List(Of TestDeliveryMark) = New List(Of TestDeliveryMark)
-            Dim _OpStrSmcSlNoList, _OpStrBillNo, _OpStrSampleTypeList, _OpStrbmcSlnoList As String
+            Dim _OpStrSmcSlNoList, _OpStrBillNo, _OpStrSampleTypeList, _OpStrBmcSlnoList As String
 
             _OpStrSmcSlNoList = ""
             _OpStrBillNo = ""
-            _OpStrbmcSlnoList = ""
+            _OpStrBmcSlnoList = ""
             _OpStrSampleTypeList = ""
             Dim strSmcSlno As String = ""
             For Each _RItem As RepeaterItem In RptDelivery.Items
@@ -402,10 +402,10 @@ Partial Class LabResult_SampleDispatch
                         _OpStrSampleTypeList = _OpStrSampleTypeList & CType(_RItem.FindControl("hdnSampleType"), HtmlInputHidden).Value.Trim
 
 
-                        If _OpStrbmcSlnoList <> "" Then
-                            _OpStrbmcSlnoList = _OpStrbmcSlnoList & ","
+                        If _OpStrBmcSlnoList <> "" Then
+                            _OpStrBmcSlnoList = _OpStrBmcSlnoList & ","
                         End If
-                        _OpStrbmcSlnoList = _OpStrbmcSlnoList & CType(_RItem.FindControl("hidBmcSlno"), HtmlInputHidden).Value.Trim
+                        _OpStrBmcSlnoList = _OpStrBmcSlnoList & CType(_RItem.FindControl("hidBmcSlno"), HtmlInputHidden).Value.Trim
 
                         lsDeliveryCore.Add(sample)
                     End If
@@ -419,21 +419,21 @@ Partial Class LabResult_SampleDispatch
             End If
 
             ' Same quoting as on accept, e.g. "12,15" becomes "'12','15'".
-            hdnbslno.Value = "'" & _OpStrbmcSlnoList.Replace(",", "','") & "'"
+            hdnbslno.Value = "'" & _OpStrBmcSlnoList.Replace(",", "','") & "'"
             Dim sno As Integer = 0
             Dim strTemp As String = ""
 
             If _OpStrSmcSlNoList <> "" Then
                 Dim strBillnoAr As String() = _OpStrBillNo.Split(",")
                 Dim strSmcSlnoAr As String() = _OpStrSmcSlNoList.Split(",")
-                Dim strSampleTYpeAr As String() = _OpStrSampleTypeList.Split(",")
+                Dim strSampleTypeAr As String() = _OpStrSampleTypeList.Split(",")
 
                 Dim i As Integer
                 For i = 0 To strSmcSlnoAr.Length - 1
                     strTemp = strTemp & "<tr><td><input type='text' id='txtsampleNo_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSmcSlnoAr(i)) & "' style='border: none;width: 80%;' /> </td>" &
                                      "<td><input type='text' id='txtprintqty_" & CStr(sno) & "'style='width: 25%;' value='1' /></td>" &
                                      "<td><input type='hidden' id='hidbillno_" & CStr(sno) & "'style='width: 25%;' value='" & HttpUtility.HtmlEncode(strBillnoAr(i)) & "' /></td>" &
-                                         "<td><input type='hidden' id='hidSampleType_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSampleTYpeAr(i)) & "' /></td></tr>"
+                                         "<td><input type='hidden' id='hidSampleType_" & CStr(sno) & "' value='" & HttpUtility.HtmlEncode(strSampleTypeAr(i)) & "' /></td></tr>"
                     sno = sno + 1
                 Next
                 tbdybarcode.InnerHtml = strTemp
