@@ -34,7 +34,7 @@ Partial Class LabResult_SampleDispatch
     End Sub
     Private Sub FillOutlet()
         Try
-            Dim _OpDt As New DataTable
+            Dim _OpDt As DataTable
             Dim _clsLabPortalBLL As New LabPortalBLL
 
             _OpDt = _clsLabPortalBLL.GetReferenceHospital("")
@@ -61,16 +61,11 @@ Partial Class LabResult_SampleDispatch
     ''' </summary>
     Private Sub FillDelivery()
         Try
-            Dim _OpDt As New DataTable
+            Dim _OpDt As DataTable
             Dim _OpDtFrom As DateTime
             Dim _OpDtTo As DateTime
             Dim HoCode As Object
             Dim _str_lab As String, IsAcceptSearch As String
-            Dim _LabField As String = ""
-
-            If CmbIssueToLab.SelectedIndex > 0 Then
-                _LabField = CmbIssueToLab.Value.Trim
-            End If
 
             If txtFromDate.Value.Trim.Length <= 0 Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please enter From date ');", True)
@@ -209,8 +204,6 @@ Partial Class LabResult_SampleDispatch
                 _genFun.RunScript(Me, "ShowError('Warning','Please select an item ');", True)
                 Exit Sub
             End If
-            rtn = False
-
             rtn = (New LabPortalBLL).SaveAcceptSample(lsDeliveryCore)
 
             If rtn = True Then
@@ -300,7 +293,7 @@ Partial Class LabResult_SampleDispatch
     End Sub
 
     Private Sub FillCancelReason()
-        Dim _OpDt As New DataTable
+        Dim _OpDt As DataTable
         Dim _clsPharmacyBLL As New PharmacyStoreBLL
         _OpDt = _clsPharmacyBLL.GetCancelReasonMaster("P")
         With CmbCancelReason
@@ -319,8 +312,6 @@ Partial Class LabResult_SampleDispatch
     ''' repeater at that point. If none are checked, it does nothing and shows no warning.
     ''' </summary>
     Protected Sub btnRejectReasonSave_Click(sender As Object, e As EventArgs) Handles btnRejectReasonSave.Click
-        ' This local instance hides the page-level _genFun inside this handler.
-        Dim _genFun As New GenFunction
         Try
             Dim lsDeliveryCore As List(Of TestDeliveryMark) = New List(Of TestDeliveryMark)
             For Each _RItem As RepeaterItem In RptDelivery.Items
